@@ -1,0 +1,53 @@
+Partial Class CustomerForm
+    Inherits System.Windows.Forms.Form
+
+    Private Sub CheckBoxChanged(sender As Object, e As EventArgs)
+        Try
+            ' A sender that is not a CheckBox throws here and ends in the warning below.
+            Dim o As CheckBox = CType(sender, CheckBox)
+            OptionComboBox.Text = ""
+            If o.Checked Then
+                TargetTextBox1.Text = SourceTextBox1.Text
+                TargetTextBox2.Text = SourceTextBox2.Text
+                TargetComboBox1.SelectedValue = CStr(SourceComboBox1.SelectedValue)
+                TargetTextBox3.Text = SourceTextBox3.Text
+                TargetTextBox4.Text = SourceTextBox4.Text
+                TargetTextBox5.Text = SourceTextBox5.Text
+                TargetTextBox6.Text = SourceTextBox6.Text
+                TargetTextBox7.Text = SourceTextBox7.Text
+                ' With no source item chosen, the target text is blanked rather than left as it
+                ' was.
+                If SourceComboBox2.SelectedItem IsNot Nothing Then
+                    TargetComboBox2.Text = CStr(SourceComboBox2.SelectedItem)
+                Else
+                    TargetComboBox2.Text = ""
+                End If
+                If SourceComboBox3.SelectedItem IsNot Nothing Then
+                    TargetComboBox3.Text = CStr(SourceComboBox3.SelectedItem)
+                Else
+                    TargetComboBox3.Text = ""
+                End If
+            Else
+                TargetTextBox1.Text = ""
+                TargetTextBox2.Text = ""
+                ' This clears the selection rather than the text, to match the SelectedValue copy
+                ' above.
+                TargetComboBox1.SelectedIndex = -1
+                TargetTextBox3.Text = ""
+                TargetTextBox4.Text = ""
+                TargetTextBox5.Text = ""
+                TargetTextBox6.Text = ""
+                TargetComboBox2.Text = ""
+                TargetTextBox7.Text = ""
+                TargetComboBox3.Text = ""
+            End If
+        Catch ex As Exception
+            ' An exception stops the copy partway, so target fields already set keep their new
+            ' values.
+            MessageBox.Show("" & ex.Message & "", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End Try
+    End Sub
+
+    Private Delegate Sub ThreadCompleted()
+
+End Class

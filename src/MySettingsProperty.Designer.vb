@@ -1,0 +1,16 @@
+Option Strict On
+Option Explicit On
+
+
+
+<Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+Friend Module MySettingsProperty
+    
+    <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+    Friend ReadOnly Property Settings() As Global.AppSettings
+        Get
+            Return Global.AppSettings.Default
+        End Get
+    End Property
+End Module
