@@ -32,31 +32,31 @@ Partial Public Class CustomerForm
         Try
             Dim ship As New ShippingInformation
 
-            ship.SelectedIndex = cbShippingSelector.SelectedIndex
-            ship.SameWithCustomer = chkSameWithCustomer.Checked
-            ship.FirstName = txtFirstNameShipping.Text
-            ship.LastName = txtLastNameShipping.Text
-            ship.Gender = cbGenderShipping.Text
-            ship.Company = txtCompanyShipping.Text
-            ship.StreetAddress = txtAddress1Shipping.Text
-            ship.Address2 = txtAddress2Shipping.Text
-            ship.City = txtCityShipping.Text
-            ship.PostCode = txtPostCodeShipping.Text
+            ship.SelectedIndex = cbShippingOption.SelectedIndex
+            ship.SameWithCustomer = chkInfoToShipping.Checked
+            ship.FirstName = txtShippingFirstName.Text
+            ship.LastName = txtShippingLastName.Text
+            ship.Gender = txtShippingMI.Text
+            ship.Company = txtShippingCompany.Text
+            ship.StreetAddress = txtShippingStreetAddress.Text
+            ship.Address2 = txtShippingAddressLine2.Text
+            ship.City = txtShippingCity.Text
+            ship.PostCode = txtShippingPostcode.Text
             ' Both the displayed text (State) and the bound value (ZoneID) are kept.
             ' LoadCustomer restores only the value.
-            ship.State = cbZoneShipping.Text
-            ship.Country = cbCountryShipping.Text
+            ship.State = cbShippingState.Text
+            ship.Country = cbShippingCountry.Text
 
             ' SelectedValue is Nothing when nothing is selected. It is stored as "" so that
             ' ZoneID and CountryID are never Nothing after a save.
-            If Not cbZoneShipping.SelectedValue Is Nothing Then
-                ship.ZoneID = CStr(cbZoneShipping.SelectedValue)
+            If Not cbShippingState.SelectedValue Is Nothing Then
+                ship.ZoneID = CStr(cbShippingState.SelectedValue)
             Else
                 ship.ZoneID = ""
             End If
 
-            If Not cbCountryShipping.SelectedValue Is Nothing Then
-                ship.CountryID = CStr(cbCountryShipping.SelectedValue)
+            If Not cbShippingCountry.SelectedValue Is Nothing Then
+                ship.CountryID = CStr(cbShippingCountry.SelectedValue)
             Else
                 ship.CountryID = ""
             End If
@@ -64,27 +64,27 @@ Partial Public Class CustomerForm
             'load billing info
             Dim billing As New BillingInformation
 
-            billing.SelectedIndex = cbBillingSelector.SelectedIndex
-            billing.SameWithShipping = chkSameWithBilling.Checked
-            billing.FirstName = txtFirstNameBilling.Text
-            billing.LastName = txtLastNameBilling.Text
-            billing.Gender = cbGenderBilling.Text
+            billing.SelectedIndex = cbBillingOption.SelectedIndex
+            billing.SameWithShipping = chkBillingSameAs.Checked
+            billing.FirstName = txtBillingFirstName.Text
+            billing.LastName = txtBillingLastName.Text
+            billing.Gender = txtBillingMI.Text
             billing.Company = txtCompany.Text
-            billing.StreetAddress = txtAddress1Billing.Text
-            billing.Address2 = txtAddress2Billing.Text
-            billing.City = txtCityBilling.Text
-            billing.PostCode = txtPostCodeBilling.Text
-            billing.State = cbZoneBilling.Text
-            billing.Country = cbCountryBilling.Text
+            billing.StreetAddress = txtBillingStreetAddress.Text
+            billing.Address2 = txtBillingAddressLine2.Text
+            billing.City = txtBillingCity.Text
+            billing.PostCode = txtBillingPostcode.Text
+            billing.State = cbBillingState.Text
+            billing.Country = cbBillingCountry.Text
 
-            If Not cbZoneBilling.SelectedValue Is Nothing Then
-                billing.ZoneID = CStr(cbZoneBilling.SelectedValue)
+            If Not cbBillingState.SelectedValue Is Nothing Then
+                billing.ZoneID = CStr(cbBillingState.SelectedValue)
             Else
                 billing.ZoneID = ""
             End If
 
-            If Not cbCountryBilling.SelectedValue Is Nothing Then
-                billing.CountryID = CStr(cbCountryBilling.SelectedValue)
+            If Not cbBillingCountry.SelectedValue Is Nothing Then
+                billing.CountryID = CStr(cbBillingCountry.SelectedValue)
             Else
                 billing.CountryID = ""
             End If
@@ -111,66 +111,66 @@ Partial Public Class CustomerForm
 
                 ' An out-of-range saved index throws here. The catch then skips every field
                 ' after it, including all billing fields.
-                cbShippingSelector.SelectedIndex = ship.SelectedIndex
-                chkSameWithCustomer.Checked = ship.SameWithCustomer
-                txtFirstNameShipping.Text = ship.FirstName
-                txtLastNameShipping.Text = ship.LastName
+                cbShippingOption.SelectedIndex = ship.SelectedIndex
+                chkInfoToShipping.Checked = ship.SameWithCustomer
+                txtShippingFirstName.Text = ship.FirstName
+                txtShippingLastName.Text = ship.LastName
                 ' A missing gender clears the selection instead of assigning Nothing as the
                 ' text.
                 If ship.Gender Is Nothing Then
-                    cbGenderShipping.SelectedIndex = -1
+                    txtShippingMI.SelectedIndex = -1
                 Else
-                    cbGenderShipping.Text = ship.Gender
+                    txtShippingMI.Text = ship.Gender
                 End If
-                txtCompanyShipping.Text = ship.Company
-                txtAddress1Shipping.Text = ship.StreetAddress
-                txtAddress2Shipping.Text = ship.Address2
-                txtCityShipping.Text = ship.City
-                txtPostCodeShipping.Text = ship.PostCode
+                txtShippingCompany.Text = ship.Company
+                txtShippingStreetAddress.Text = ship.StreetAddress
+                txtShippingAddressLine2.Text = ship.Address2
+                txtShippingCity.Text = ship.City
+                txtShippingPostcode.Text = ship.PostCode
 
                 ' An empty ID, as saved by SaveCustomerAt for no selection, is written back as
                 ' "".
                 If String.IsNullOrEmpty(ship.ZoneID) Then
-                    cbZoneShipping.SelectedValue = ""
+                    cbShippingState.SelectedValue = ""
                 Else
-                    cbZoneShipping.SelectedValue = CStr(IIf(Not ship.ZoneID Is Nothing, ship.ZoneID.ToString, ""))
+                    cbShippingState.SelectedValue = CStr(IIf(Not ship.ZoneID Is Nothing, ship.ZoneID.ToString, ""))
                 End If
 
                 If String.IsNullOrEmpty(ship.CountryID) Then
-                    cbCountryShipping.SelectedValue = ""
+                    cbShippingCountry.SelectedValue = ""
                 Else
-                    cbCountryShipping.SelectedValue = CStr(IIf(Not ship.CountryID Is Nothing, ship.CountryID.ToString, ""))
+                    cbShippingCountry.SelectedValue = CStr(IIf(Not ship.CountryID Is Nothing, ship.CountryID.ToString, ""))
                 End If
             End If
 
             If Not cust.BillingInfo Is Nothing Then
                 Dim billing As BillingInformation = cust.BillingInfo
 
-                cbBillingSelector.SelectedIndex = billing.SelectedIndex
-                chkSameWithBilling.Checked = billing.SameWithShipping
-                txtFirstNameBilling.Text = billing.FirstName
-                txtLastNameBilling.Text = billing.LastName
+                cbBillingOption.SelectedIndex = billing.SelectedIndex
+                chkBillingSameAs.Checked = billing.SameWithShipping
+                txtBillingFirstName.Text = billing.FirstName
+                txtBillingLastName.Text = billing.LastName
                 If billing.Gender Is Nothing Then
-                    cbGenderBilling.SelectedIndex = -1
+                    txtBillingMI.SelectedIndex = -1
                 Else
-                    cbGenderBilling.Text = billing.Gender
+                    txtBillingMI.Text = billing.Gender
                 End If
                 txtCompany.Text = billing.Company
-                txtAddress1Billing.Text = billing.StreetAddress
-                txtAddress2Billing.Text = billing.Address2
-                txtCityBilling.Text = billing.City
-                txtPostCodeBilling.Text = billing.PostCode
+                txtBillingStreetAddress.Text = billing.StreetAddress
+                txtBillingAddressLine2.Text = billing.Address2
+                txtBillingCity.Text = billing.City
+                txtBillingPostcode.Text = billing.PostCode
 
                 If String.IsNullOrEmpty(billing.ZoneID) Then
-                    cbZoneBilling.SelectedValue = ""
+                    cbBillingState.SelectedValue = ""
                 Else
-                    cbZoneBilling.SelectedValue = CStr(IIf(Not billing.ZoneID Is Nothing, billing.ZoneID.ToString, ""))
+                    cbBillingState.SelectedValue = CStr(IIf(Not billing.ZoneID Is Nothing, billing.ZoneID.ToString, ""))
                 End If
 
                 If Not String.IsNullOrEmpty(billing.CountryID) Then
-                    cbCountryBilling.SelectedValue = CStr(IIf(Not billing.CountryID Is Nothing, billing.CountryID.ToString, ""))
+                    cbBillingCountry.SelectedValue = CStr(IIf(Not billing.CountryID Is Nothing, billing.CountryID.ToString, ""))
                 Else
-                    cbCountryBilling.SelectedValue = ""
+                    cbBillingCountry.SelectedValue = ""
                 End If
             End If
 

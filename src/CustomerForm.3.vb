@@ -20,12 +20,12 @@ Partial Public NotInheritable Class CustomerForm
                 SaveCustomerAt(previousCustomer, _selectedIndex)
             End If
 
-            Dim ID As String = dtgCustomers.Item(StaticInitializerHolder.GetString("|JLKPRZMv{"), e.RowIndex).Value.ToString()
-            Dim Name As String = dtgCustomers.Item(StaticInitializerHolder.GetString("yVMLKq^RZ"), e.RowIndex).Value.ToString()
-            Dim LName As String = dtgCustomers.Item(2, e.RowIndex).Value.ToString()
-            Dim Email As String = dtgCustomers.Item(StaticInitializerHolder.GetString("|VKF"), e.RowIndex).Value.ToString()
-            Dim Tel As String = dtgCustomers.Item(StaticInitializerHolder.GetString("lK^KZ"), e.RowIndex).Value.ToString()
-            Dim City As String = dtgCustomers.Item(StaticInitializerHolder.GetString("zR^VS~[[MZLL"), e.RowIndex).Value.ToString()
+            Dim ID As String = dgvCustomers.Item(StaticInitializerHolder.GetString("|JLKPRZMv{"), e.RowIndex).Value.ToString()
+            Dim Name As String = dgvCustomers.Item(StaticInitializerHolder.GetString("yVMLKq^RZ"), e.RowIndex).Value.ToString()
+            Dim LName As String = dgvCustomers.Item(2, e.RowIndex).Value.ToString()
+            Dim Email As String = dgvCustomers.Item(StaticInitializerHolder.GetString("|VKF"), e.RowIndex).Value.ToString()
+            Dim Tel As String = dgvCustomers.Item(StaticInitializerHolder.GetString("lK^KZ"), e.RowIndex).Value.ToString()
+            Dim City As String = dgvCustomers.Item(StaticInitializerHolder.GetString("zR^VS~[[MZLL"), e.RowIndex).Value.ToString()
             Dim key As String = StaticInitializerHolder.GetString("`") & ID & StaticInitializerHolder.GetString("`") & Name & StaticInitializerHolder.GetString("`") & LName & StaticInitializerHolder.GetString("`") & Email & StaticInitializerHolder.GetString("`") & Tel & StaticInitializerHolder.GetString("`") & City & StaticInitializerHolder.GetString("`")
 
             Dim index As Integer = CustomerIndex(key)
@@ -38,23 +38,23 @@ Partial Public NotInheritable Class CustomerForm
             DisplayCustomerLocation(CInt(C.CountryID), CInt(C.ZoneID), C.ShippingInfo, C.BillingInfo)
             txtFirstName.Text = C.FirstName
             txtLastName.Text = C.LastName
-            cmbGender.Text = CStr(C.Gender)
+            txtMI.Text = CStr(C.Gender)
             txtCompany.Text = C.Company
-            txtAddress.Text = C.StreetAddress
-            txtAddress2.Text = C.Address2
+            txtStreetAddress.Text = C.StreetAddress
+            txtAddressLine2.Text = C.Address2
             txtCity.Text = C.City
             txtPostCode.Text = C.PostCode
             txtTelephone.Text = C.Telephone
-            txtFax.Text = C.Fax
+            txtFaxNumber.Text = C.Fax
             txtDOB.Text = C.DOB.Split(" "c)(0)
-            txtEmail.Text = C.EmailAddress
+            txtEmailAddress.Text = C.EmailAddress
 
-            cmbShippingAddressBook.DataSource = ActiveUser.GetAddressBookList(C.AddressBook)
-            cmbShippingAddressBook.DisplayMember = StaticInitializerHolder.GetString("i^SJZ")
-            cmbShippingAddressBook.ValueMember = StaticInitializerHolder.GetString("tZF")
-            cmbBillingAddressBook.DataSource = ActiveUser.GetAddressBookList(C.AddressBook)
-            cmbBillingAddressBook.DisplayMember = StaticInitializerHolder.GetString("i^SJZ")
-            cmbBillingAddressBook.ValueMember = StaticInitializerHolder.GetString("tZF")
+            cbShippingOption.DataSource = ActiveUser.GetAddressBookList(C.AddressBook)
+            cbShippingOption.DisplayMember = StaticInitializerHolder.GetString("i^SJZ")
+            cbShippingOption.ValueMember = StaticInitializerHolder.GetString("tZF")
+            cbBillingOption.DataSource = ActiveUser.GetAddressBookList(C.AddressBook)
+            cbBillingOption.DisplayMember = StaticInitializerHolder.GetString("i^SJZ")
+            cbBillingOption.ValueMember = StaticInitializerHolder.GetString("tZF")
 
             If Not Carts.ContainsKey(C.CustomerID) Then
                 C.ShippingInfo = Nothing
@@ -67,37 +67,37 @@ Partial Public NotInheritable Class CustomerForm
                 Carts.Add(C.CustomerID, newCart)
             End If
 
-            chkShippingOption.Checked = False
-            chkBillingOption.Checked = False
-            cmbShippingMethod.SelectedIndex = -1
-            cmbPaymentMethod.SelectedIndex = -1
-            txtCouponCode.Enabled = True
+            chkInfoToShipping.Checked = False
+            chkBillingSameAs.Checked = False
+            cbShippingMethod.SelectedIndex = -1
+            cbPaymentMethod.SelectedIndex = -1
+            txtDiscountCoupon.Enabled = True
             txtComments.Enabled = True
-            cmbShippingMethod.Enabled = True
-            cmbPaymentMethod.Enabled = True
+            cbShippingMethod.Enabled = True
+            cbPaymentMethod.Enabled = True
             btnCheckout.Enabled = True
 
             'clear address inputs
             txtShippingFirstName.Text = ""
             txtShippingLastName.Text = ""
-            cmbShippingGender.SelectedIndex = -1
+            txtShippingMI.SelectedIndex = -1
             txtShippingCompany.Text = ""
-            txtShippingAddress.Text = ""
-            txtShippingAddress2.Text = ""
+            txtShippingStreetAddress.Text = ""
+            txtShippingAddressLine2.Text = ""
             txtShippingCity.Text = ""
-            cmbShippingZone.SelectedValue = ""
+            cbShippingState.SelectedValue = ""
             txtShippingPostCode.Text = ""
-            cmbShippingCountry.SelectedValue = ""
+            cbShippingCountry.SelectedValue = ""
             txtBillingFirstName.Text = ""
             txtBillingLastName.Text = ""
-            cmbBillingGender.SelectedIndex = -1
+            txtBillingMI.SelectedIndex = -1
             txtBillingCompany.Text = ""
-            txtBillingAddress.Text = ""
-            txtBillingAddress2.Text = ""
+            txtBillingStreetAddress.Text = ""
+            txtBillingAddressLine2.Text = ""
             txtBillingCity.Text = ""
-            cmbBillingZone.SelectedValue = ""
+            cbBillingState.SelectedValue = ""
             txtBillingPostCode.Text = ""
-            cmbBillingCountry.SelectedValue = ""
+            cbBillingCountry.SelectedValue = ""
 
             LoadCustomer(C)
             LoadCustomerCart(C.CustomerID)
@@ -117,14 +117,14 @@ Partial Public NotInheritable Class CustomerForm
                     If Not address Is Nothing Then
                         txtShippingFirstName.Text = address.FirstName
                         txtShippingLastName.Text = address.LastName
-                        cmbShippingGender.Text = CStr(address.Gender)
+                        txtShippingMI.Text = CStr(address.Gender)
                         txtShippingCompany.Text = address.Company
-                        txtShippingAddress.Text = address.StreetAddress
-                        txtShippingAddress2.Text = address.Address2
+                        txtShippingStreetAddress.Text = address.StreetAddress
+                        txtShippingAddressLine2.Text = address.Address2
                         txtShippingCity.Text = address.City
-                        cmbShippingZone.SelectedValue = CInt(address.ZoneID)
+                        cbShippingState.SelectedValue = CInt(address.ZoneID)
                         txtShippingPostCode.Text = address.PostCode
-                        cmbShippingCountry.SelectedValue = CInt(address.CountryID)
+                        cbShippingCountry.SelectedValue = CInt(address.CountryID)
                         ShippingCountryChanged(sender, New EventArgs())
                     End If
                 End If

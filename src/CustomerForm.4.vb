@@ -1,6 +1,12 @@
 Partial Class CustomerForm
     Inherits System.Windows.Forms.Form
 
+    ' The controls CheckBoxChanged copies between: those of the tab the changed box fills (Target)
+    ' and of the tab it copies from (Source).
+    Private OptionComboBox, SourceComboBox1, SourceComboBox2, SourceComboBox3, TargetComboBox1, TargetComboBox2, TargetComboBox3 As ComboBox
+    Private SourceTextBox1, SourceTextBox2, SourceTextBox3, SourceTextBox4, SourceTextBox5, SourceTextBox6, SourceTextBox7 As TextBox
+    Private TargetTextBox1, TargetTextBox2, TargetTextBox3, TargetTextBox4, TargetTextBox5, TargetTextBox6, TargetTextBox7 As TextBox
+
     Private Sub CheckBoxChanged(sender As Object, e As EventArgs)
         Try
             ' A sender that is not a CheckBox throws here and ends in the warning below.

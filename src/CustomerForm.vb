@@ -163,6 +163,8 @@ Partial Public NotInheritable Class CustomerForm
     Friend WithEvents cbShippingState As System.Windows.Forms.ComboBox
     Friend WithEvents cbBillingState As System.Windows.Forms.ComboBox
     Friend WithEvents btnRecalculate As System.Windows.Forms.Button
+    Friend WithEvents txtComments As System.Windows.Forms.TextBox
+    Friend WithEvents btnCheckout As System.Windows.Forms.Button
     ''' <summary>
     ''' These three are declared as ComboBox, not TextBox, so their value is read through Text
     ''' or the ComboBox selection members.
@@ -284,5 +286,113 @@ Partial Public NotInheritable Class CustomerForm
     ''' </summary>
     Private Shared _customerCache() As Customer
     Private Shared _productCache() As Product
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private Sub InitializeComponent()
+        Dim list As Func(Of ComboBox) = Function() New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList}
+        Dim gender As Func(Of ComboBox) = Function()
+                                              Dim cb As New ComboBox()
+                                              cb.Items.AddRange(New Object() {"m", "f"})
+                                              Return cb
+                                          End Function
+
+        dgvCustomers = New DataGridView() With {.Location = New Point(8, 8), .Size = New Size(984, 200), .ReadOnly = True,
+            .AllowUserToAddRows = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .RowHeadersVisible = False}
+        CustomerID = New DataGridViewTextBoxColumn() With {.Name = "|JLKPRZMv{", .HeaderText = "ID"}
+        FirstName = New DataGridViewTextBoxColumn() With {.Name = "yVMLKq^RZ", .HeaderText = "First name"}
+        LastName = New DataGridViewTextBoxColumn() With {.Name = "LastName", .HeaderText = "Last name"}
+        EmailAddress = New DataGridViewTextBoxColumn() With {.Name = "|VKF", .HeaderText = "E-mail", .Width = 180}
+        Telephone = New DataGridViewTextBoxColumn() With {.Name = "lK^KZ", .HeaderText = "Telephone"}
+        City = New DataGridViewTextBoxColumn() With {.Name = "zR^VS~[[MZLL", .HeaderText = "City"}
+        State = New DataGridViewTextBoxColumn() With {.Name = "State", .HeaderText = "State"}
+        Country = New DataGridViewTextBoxColumn() With {.Name = "Country", .HeaderText = "Country"}
+        dgvCustomers.Columns.AddRange(New DataGridViewColumn() {CustomerID, FirstName, LastName, EmailAddress, Telephone, City, State, Country})
+
+        UserInformationTabs = New TabControl() With {.Location = New Point(8, 216), .Size = New Size(560, 300)}
+        CustomerInfoTab = New TabPage("Customer")
+        ShippingTab = New TabPage("Shipping")
+        tabBilling = New TabPage("Billing")
+        UserInformationTabs.TabPages.AddRange(New TabPage() {CustomerInfoTab, ShippingTab, tabBilling})
+
+        txtFirstName = Field(CustomerInfoTab, Label1, "First name", New TextBox(), 0, 0)
+        txtLastName = Field(CustomerInfoTab, Label2, "Last name", New TextBox(), 0, 1)
+        txtMI = Field(CustomerInfoTab, Label3, "Gender", gender(), 0, 2)
+        txtCompany = Field(CustomerInfoTab, Label4, "Company", New TextBox(), 0, 3)
+        txtStreetAddress = Field(CustomerInfoTab, Label5, "Street", New TextBox(), 0, 4)
+        txtAddressLine2 = Field(CustomerInfoTab, Label6, "Line 2", New TextBox(), 0, 5)
+        txtCity = Field(CustomerInfoTab, Label7, "City", New TextBox(), 0, 6)
+        txtPostcode = Field(CustomerInfoTab, Label8, "Postcode", New TextBox(), 1, 0)
+        cbCountry = Field(CustomerInfoTab, Label9, "Country", list(), 1, 1)
+        cbState = Field(CustomerInfoTab, Label10, "State", list(), 1, 2)
+        txtTelephone = Field(CustomerInfoTab, Label11, "Telephone", New TextBox(), 1, 3)
+        txtFaxNumber = Field(CustomerInfoTab, Label12, "Fax", New TextBox(), 1, 4)
+        txtDob = Field(CustomerInfoTab, Label13, "Date of birth", New TextBox(), 1, 5)
+        txtEmailAddress = Field(CustomerInfoTab, Label14, "E-mail", New TextBox(), 1, 6)
+
+        chkInfoToShipping = Field(ShippingTab, Label15, "", New CheckBox() With {.Text = "Same as customer"}, 0, 0)
+        cbShippingOption = Field(ShippingTab, Label16, "Address book", list(), 1, 0)
+        txtShippingFirstName = Field(ShippingTab, Label17, "First name", New TextBox(), 0, 1)
+        txtShippingLastName = Field(ShippingTab, Label18, "Last name", New TextBox(), 0, 2)
+        txtShippingMI = Field(ShippingTab, Label19, "Gender", gender(), 0, 3)
+        txtShippingCompany = Field(ShippingTab, Label20, "Company", New TextBox(), 0, 4)
+        txtShippingStreetAddress = Field(ShippingTab, Label21, "Street", New TextBox(), 0, 5)
+        txtShippingAddressLine2 = Field(ShippingTab, Label22, "Line 2", New TextBox(), 0, 6)
+        txtShippingCity = Field(ShippingTab, Label23, "City", New TextBox(), 1, 1)
+        txtShippingPostcode = Field(ShippingTab, Label24, "Postcode", New TextBox(), 1, 2)
+        cbShippingCountry = Field(ShippingTab, Label25, "Country", list(), 1, 3)
+        cbShippingState = Field(ShippingTab, Label26, "State", list(), 1, 4)
+
+        chkBillingSameAs = Field(tabBilling, Label27, "", New CheckBox() With {.Text = "Same as shipping"}, 0, 0)
+        cbBillingOption = Field(tabBilling, Label28, "Address book", list(), 1, 0)
+        txtBillingFirstName = Field(tabBilling, Label29, "First name", New TextBox(), 0, 1)
+        txtBillingLastName = Field(tabBilling, Label30, "Last name", New TextBox(), 0, 2)
+        txtBillingMI = Field(tabBilling, Label31, "Gender", gender(), 0, 3)
+        txtBillingCompany = Field(tabBilling, Label32, "Company", New TextBox(), 0, 4)
+        txtBillingStreetAddress = Field(tabBilling, Label33, "Street", New TextBox(), 0, 5)
+        txtBillingAddressLine2 = Field(tabBilling, Label34, "Line 2", New TextBox(), 0, 6)
+        txtBillingCity = Field(tabBilling, Label35, "City", New TextBox(), 1, 1)
+        txtBillingPostcode = Field(tabBilling, Label36, "Postcode", New TextBox(), 1, 2)
+        cbBillingCountry = Field(tabBilling, Label37, "Country", list(), 1, 3)
+        cbBillingState = Field(tabBilling, Label38, "State", list(), 1, 4)
+
+        pnlSummary = New Panel() With {.Location = New Point(576, 216), .Size = New Size(416, 460)}
+        dgvProducts = New DataGridView() With {.Size = New Size(416, 200), .ReadOnly = True, .AllowUserToAddRows = False, .RowHeadersVisible = False}
+        ProductID = New DataGridViewTextBoxColumn() With {.HeaderText = "Product", .Width = 70}
+        ProductName = New DataGridViewTextBoxColumn() With {.HeaderText = "Name", .Width = 130}
+        UnitPriceColumn = New DataGridViewTextBoxColumn() With {.HeaderText = "Price", .Width = 70}
+        QuantityColumn = New DataGridViewTextBoxColumn() With {.HeaderText = "Qty", .Width = 50}
+        Total = New DataGridViewTextBoxColumn() With {.HeaderText = "Total", .Width = 70}
+        dgvProducts.Columns.AddRange(New DataGridViewColumn() {ProductID, ProductName, UnitPriceColumn, QuantityColumn, Total})
+        pnlSummary.Controls.Add(dgvProducts)
+        lblTotalItems = Field(pnlSummary, Label39, "Total items", New Label() With {.Text = "0"}, 0, 7)
+        cbShippingMethod = Field(pnlSummary, Label40, "Shipping", list(), 0, 8)
+        cbPaymentMethod = Field(pnlSummary, Label41, "Payment", list(), 0, 9)
+        txtDiscountCoupon = Field(pnlSummary, Label42, "Coupon", New TextBox(), 0, 10)
+        txtComments = Field(pnlSummary, Label43, "Comments", New TextBox() With {.Multiline = True, .Height = 50}, 0, 11)
+        btnCheckout = Field(pnlSummary, Label44, "", New Button() With {.Text = "Checkout"}, 0, 13)
+
+        Controls.AddRange(New Control() {dgvCustomers, UserInformationTabs, pnlSummary})
+        ClientSize = New Size(1000, 684)
+        Text = "Customers"
+    End Sub
+
+    ''' <summary>Puts a caption and its input on a page, in one of two columns of rows.</summary>
+    Private Function Field(ByVal page As Control, ByRef caption As Label, ByVal text As String, ByVal input As Control, ByVal column As Integer, ByVal row As Integer) As Control
+        caption = New Label() With {.Text = text, .Location = New Point(8 + column * 270, 12 + row * 30), .AutoSize = True}
+        input.Location = New Point(100 + column * 270, 8 + row * 30)
+        input.Width = 160
+        page.Controls.AddRange(New Control() {caption, input})
+        Return input
+    End Function
 
 End Class

@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 
 
+Namespace My
 
 <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
@@ -14,3 +15,4 @@ Friend Module MySettingsProperty
         End Get
     End Property
 End Module
+End Namespace

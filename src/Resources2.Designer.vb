@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 
 
+Namespace My.Resources
 
 '''<summary>
 '''  A strongly-typed resource class, for looking up localized strings, etc.
@@ -16,6 +17,19 @@ Friend Module Resources2
     Private resourceCulture As Global.System.Globalization.CultureInfo
 
     '''<summary>
+    '''  Returns the cached ResourceManager instance used by this class.
+    '''</summary>
+    <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Get
+            If Object.ReferenceEquals(resourceMan, Nothing) Then
+                resourceMan = New Global.System.Resources.ResourceManager("___codefort.Resources", GetType(Resources2).Assembly)
+            End If
+            Return resourceMan
+        End Get
+    End Property
+
+    '''<summary>
     '''  Overrides the current thread's CurrentUICulture property for all
     '''  resource lookups using this strongly typed resource class.
     '''</summary>
@@ -28,4 +42,11 @@ Friend Module Resources2
             resourceCulture = value
         End Set
     End Property
+
+    Friend ReadOnly Property o() As String
+        Get
+            Return ResourceManager.GetString("o", resourceCulture)
+        End Get
+    End Property
 End Module
+End Namespace
