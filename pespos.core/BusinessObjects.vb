@@ -1,7 +1,7 @@
 Namespace BusinessObjects
 
-    Public Class Customer
-        Public CustomerID As String
+    ''' <summary>What every address holds: a customer's own, an address book entry, an order's tab.</summary>
+    Public MustInherit Class Address
         Public FirstName As String
         Public LastName As String
         Public Gender As String
@@ -10,8 +10,13 @@ Namespace BusinessObjects
         Public Address2 As String
         Public City As String
         Public PostCode As String
-        Public CountryID As String
         Public ZoneID As String
+        Public CountryID As String
+    End Class
+
+    Public Class Customer
+        Inherits Address
+        Public CustomerID As String
         Public Telephone As String
         Public Fax As String
         Public DOB As String
@@ -23,33 +28,15 @@ Namespace BusinessObjects
 
     ''' <summary>One saved address of a customer.</summary>
     Public Class AddressBook
-        Public FirstName As String
-        Public LastName As String
-        Public Gender As String
-        Public Company As String
-        Public StreetAddress As String
-        Public Address2 As String
-        Public City As String
-        Public PostCode As String
-        Public ZoneID As String
-        Public CountryID As String
+        Inherits Address
     End Class
 
     ''' <summary>What a tab of an order's address holds, kept while another customer is shown.</summary>
     Public MustInherit Class AddressInformation
+        Inherits Address
         Public SelectedIndex As Integer
-        Public FirstName As String
-        Public LastName As String
-        Public Gender As String
-        Public Company As String
-        Public StreetAddress As String
-        Public Address2 As String
-        Public City As String
-        Public PostCode As String
         Public State As String
         Public Country As String
-        Public ZoneID As String
-        Public CountryID As String
     End Class
 
     Public Class ShippingInformation
