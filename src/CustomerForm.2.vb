@@ -69,7 +69,7 @@ Partial Public Class CustomerForm
             billing.FirstName = txtBillingFirstName.Text
             billing.LastName = txtBillingLastName.Text
             billing.Gender = txtBillingMI.Text
-            billing.Company = txtCompany.Text
+            billing.Company = txtBillingCompany.Text
             billing.StreetAddress = txtBillingStreetAddress.Text
             billing.Address2 = txtBillingAddressLine2.Text
             billing.City = txtBillingCity.Text
@@ -155,7 +155,7 @@ Partial Public Class CustomerForm
                 Else
                     txtBillingMI.Text = billing.Gender
                 End If
-                txtCompany.Text = billing.Company
+                txtBillingCompany.Text = billing.Company
                 txtBillingStreetAddress.Text = billing.StreetAddress
                 txtBillingAddressLine2.Text = billing.Address2
                 txtBillingCity.Text = billing.City

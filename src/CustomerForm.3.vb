@@ -10,7 +10,7 @@ Partial Public NotInheritable Class CustomerForm
 
 #Region "Events"
 
-    Private Sub LoadCustomerFromGridRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub LoadCustomerFromGridRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCustomers.CellClick
         Try
             If e.RowIndex <= -1 Then
                 Exit Sub

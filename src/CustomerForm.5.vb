@@ -94,10 +94,27 @@ Partial Public NotInheritable Class CustomerForm
         list.SelectedIndex = -1
     End Sub
 
+    ''' <summary>
+    ''' Shows the customer's country and, in the state list, that country's zones with the
+    ''' customer's zone chosen. Readies the shipping and billing state lists for the countries that
+    ''' their saved entries name (every zone where there is none), so that LoadCustomer can choose
+    ''' their zones.
+    ''' </summary>
     Private Sub DisplayCustomerLocation(ByVal countryID As Integer, ByVal zoneID As Integer, ByVal shipping As ShippingInformation, ByVal billing As BillingInformation)
+        cbCountry.SelectedValue = CStr(countryID)
+        Bind(cbState, ZoneRows(CStr(countryID)))
+        cbState.SelectedValue = CStr(zoneID)
+        Bind(cbShippingState, ZoneRows(If(shipping Is Nothing, "", shipping.CountryID)))
+        Bind(cbBillingState, ZoneRows(If(billing Is Nothing, "", billing.CountryID)))
     End Sub
 
+    ''' <summary>Shows the lines of the customer's cart and their number.</summary>
     Private Sub LoadCustomerCart(ByVal customerID As String)
+        dgvProducts.Rows.Clear()
+        For Each line As Product In Carts(customerID).Products
+            dgvProducts.Rows.Add(line.ProductID, line.Name, line.Price, line.Quantity, line.Price * line.Quantity)
+        Next
+        lblTotalItems.Text = CStr(dgvProducts.Rows.Count)
     End Sub
 
     Private Sub ShippingCountryChanged(ByVal sender As Object, ByVal e As EventArgs)

@@ -1,3 +1,6 @@
+Imports System.Reflection
+Imports pespos.core.BusinessObjects
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class CustomerFormTests
@@ -10,6 +13,27 @@ Public Class CustomerFormTests
         Application.DoEvents()
         Return form
     End Function
+
+    ''' <summary>Runs an action and closes, from within their modal loops, the message boxes it shows; counts them.</summary>
+    Private Shared Function MessageBoxesShownBy(ByVal action As Action) As Integer
+        Dim shown As Integer = 0
+        Using closer As New Timer() With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) Not TypeOf f Is ___codefort.CustomerForm).ToArray()
+                                            box.Close()
+                                            shown += 1
+                                        Next
+                                    End Sub
+            closer.Start()
+            action()
+        End Using
+        Return shown
+    End Function
+
+    ''' <summary>Clicks a cell of the customer grid's row.</summary>
+    Private Shared Sub ClickRow(ByVal form As ___codefort.CustomerForm, ByVal row As Integer)
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.dgvCustomers, {New DataGridViewCellEventArgs(1, row)})
+    End Sub
 
     <Fact>
     Public Sub WindowStartsWithCustomerGridAndItsColumns()
@@ -25,6 +49,65 @@ Public Class CustomerFormTests
         Using form = StartForm()
             Dim rows = form.dgvCustomers.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToArray()
             Assert.Equal({"1|Ada|Lovelace|ada@example.com|555-1|Berlin|Berlin|Germany", "2|Bob|Stone|bob@example.com|555-3|Colmar|Alsace|France"}, rows)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableDatabaseShowsAMessageAndLeavesTheGridEmpty()
+        TestDatabase.Fill()
+        AppSettings.Default("DbPort") = 1
+        Try
+            Using form As New ___codefort.CustomerForm()
+                Assert.Equal(1, MessageBoxesShownBy(AddressOf form.Show))
+                Assert.Equal(0, form.dgvCustomers.Rows.Count)
+            End Using
+        Finally
+            AppSettings.Default("DbPort") = 3306
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingACustomerShowsItAndKeepsItsShippingAndBillingEntries()
+        Using form = StartForm()
+            ClickRow(form, 0)
+            Assert.Equal({"Ada", "Lovelace", "f", "Engines Ltd", "1 Main St", "Flat 2", "Berlin", "10115", "555-1", "555-2", "ada@example.com", "Germany", "Berlin"},
+                         {form.txtFirstName.Text, form.txtLastName.Text, form.txtMI.Text, form.txtCompany.Text, form.txtStreetAddress.Text, form.txtAddressLine2.Text,
+                          form.txtCity.Text, form.txtPostcode.Text, form.txtTelephone.Text, form.txtFaxNumber.Text, form.txtEmailAddress.Text, form.cbCountry.Text, form.cbState.Text})
+            Assert.Equal(New Date(1815, 12, 10).ToString().Split(" "c)(0), form.txtDob.Text)
+            For Each book In {form.cbShippingOption, form.cbBillingOption}
+                Assert.Equal({"", "100", "101"}, Enumerable.Range(0, book.Items.Count).Select(Function(i) CStr(DirectCast(book.Items(i), DataRowView)(book.ValueMember))).ToArray())
+                Assert.Equal("Ada Byron, 5 Port Rd, Hamburg", book.GetItemText(book.Items(1)))
+            Next
+
+            form.txtShippingFirstName.Text = "Typed"
+            form.cbShippingCountry.SelectedValue = "2"
+            form.cbShippingState.SelectedValue = "20"
+            form.txtBillingCompany.Text = "Bill Co"
+            ClickRow(form, 1)
+            Assert.Equal("Bob", form.txtFirstName.Text)
+            Assert.Equal({"", "", -1, -1}, {form.txtShippingFirstName.Text, form.txtBillingCompany.Text, form.cbShippingCountry.SelectedIndex, form.cbShippingState.SelectedIndex})
+
+            ClickRow(form, 0)
+            Assert.Equal({"Typed", "France", "Alsace", "Bill Co", "Engines Ltd"},
+                         {form.txtShippingFirstName.Text, form.cbShippingCountry.Text, form.cbShippingState.Text, form.txtBillingCompany.Text, form.txtCompany.Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HeaderClickChoosesNobodyAndTheCartShowsItsLines()
+        Using form = StartForm()
+            ' Mono's grid raises no CellClick for its header row: the handler gets the event that .NET's raises.
+            Dim handler = GetType(___codefort.CustomerForm).GetMethod("LoadCustomerFromGridRow", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Assert.Equal(0, MessageBoxesShownBy(Sub() handler.Invoke(form, {form.dgvCustomers, New DataGridViewCellEventArgs(1, -1)})))
+            Assert.Equal("", form.txtFirstName.Text)
+
+            ClickRow(form, 0)
+            Assert.Equal({0, "0"}, {form.dgvProducts.Rows.Count, form.lblTotalItems.Text})
+            ___codefort.CustomerForm.Carts("1").Products.Add(New Product With {.ProductID = "P1", .Name = "Lamp", .Price = 2.5, .Quantity = 2})
+            ClickRow(form, 1)
+            ClickRow(form, 0)
+            Assert.Equal({"P1", "Lamp", 2.5, 2, 5.0}, form.dgvProducts.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))
+            Assert.Equal("1", form.lblTotalItems.Text)
         End Using
     End Sub
 
