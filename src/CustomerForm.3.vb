@@ -107,7 +107,7 @@ Partial Public NotInheritable Class CustomerForm
         End Try
     End Sub
 
-    Private Sub OnAddressSelected(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnAddressSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbShippingOption.SelectedIndexChanged
         Try
             Dim cmb As ComboBox = CType(sender, ComboBox)
             If Not cmb.SelectedValue Is Nothing And _customersLoaded Then
@@ -122,10 +122,10 @@ Partial Public NotInheritable Class CustomerForm
                         txtShippingStreetAddress.Text = address.StreetAddress
                         txtShippingAddressLine2.Text = address.Address2
                         txtShippingCity.Text = address.City
-                        cbShippingState.SelectedValue = CInt(address.ZoneID)
                         txtShippingPostCode.Text = address.PostCode
-                        cbShippingCountry.SelectedValue = CInt(address.CountryID)
+                        cbShippingCountry.SelectedValue = CStr(address.CountryID)
                         ShippingCountryChanged(sender, New EventArgs())
+                        cbShippingState.SelectedValue = CStr(address.ZoneID)
                     End If
                 End If
             End If

@@ -117,7 +117,14 @@ Partial Public NotInheritable Class CustomerForm
         lblTotalItems.Text = CStr(dgvProducts.Rows.Count)
     End Sub
 
-    Private Sub ShippingCountryChanged(ByVal sender As Object, ByVal e As EventArgs)
+    ''' <summary>
+    ''' Fills the shipping state list with the zones of the country that cbShippingCountry shows
+    ''' (every zone where it shows none), keeping the chosen zone when it is one of them.
+    ''' </summary>
+    Private Sub ShippingCountryChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbShippingCountry.SelectedIndexChanged
+        Dim zoneID As Object = cbShippingState.SelectedValue
+        Bind(cbShippingState, ZoneRows(CStr(cbShippingCountry.SelectedValue)))
+        cbShippingState.SelectedValue = If(zoneID, "")
     End Sub
 
 End Class

@@ -111,4 +111,21 @@ Public Class CustomerFormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ChoosingAnAddressBookEntryFillsTheShippingTab()
+        Using form = StartForm()
+            ClickRow(form, 0)
+            For Each entry In {({"100", "Ada", "Byron", "f", "Home Co", "5 Port Rd", "Unit 1", "Hamburg", "20095", "Hamburg", "Germany"}),
+                               ({"101", "Ann", "King", "f", "", "7 Quai Est", "", "Strasbourg", "67000", "Alsace", "France"})}
+                form.cbShippingOption.SelectedValue = entry(0)
+                Assert.Equal(entry, {CStr(form.cbShippingOption.SelectedValue), form.txtShippingFirstName.Text, form.txtShippingLastName.Text, form.txtShippingMI.Text,
+                    form.txtShippingCompany.Text, form.txtShippingStreetAddress.Text, form.txtShippingAddressLine2.Text, form.txtShippingCity.Text,
+                    form.txtShippingPostcode.Text, form.cbShippingState.Text, form.cbShippingCountry.Text})
+            Next
+
+            form.cbShippingOption.SelectedIndex = 0
+            Assert.Equal({"Ann", "Alsace", "France"}, {form.txtShippingFirstName.Text, form.cbShippingState.Text, form.cbShippingCountry.Text})
+        End Using
+    End Sub
+
 End Class
