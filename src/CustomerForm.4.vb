@@ -7,10 +7,11 @@ Partial Class CustomerForm
     Private SourceTextBox1, SourceTextBox2, SourceTextBox3, SourceTextBox4, SourceTextBox5, SourceTextBox6, SourceTextBox7 As TextBox
     Private TargetTextBox1, TargetTextBox2, TargetTextBox3, TargetTextBox4, TargetTextBox5, TargetTextBox6, TargetTextBox7 As TextBox
 
-    Private Sub CheckBoxChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBoxChanged(sender As Object, e As EventArgs) Handles chkInfoToShipping.CheckedChanged, chkBillingSameAs.CheckedChanged
         Try
             ' A sender that is not a CheckBox throws here and ends in the warning below.
             Dim o As CheckBox = CType(sender, CheckBox)
+            PointCopyAt(o)
             OptionComboBox.Text = ""
             If o.Checked Then
                 TargetTextBox1.Text = SourceTextBox1.Text
@@ -24,7 +25,7 @@ Partial Class CustomerForm
                 ' With no source item chosen, the target text is blanked rather than left as it
                 ' was.
                 If SourceComboBox2.SelectedItem IsNot Nothing Then
-                    TargetComboBox2.Text = CStr(SourceComboBox2.SelectedItem)
+                    TargetComboBox2.Text = SourceComboBox2.GetItemText(SourceComboBox2.SelectedItem)
                 Else
                     TargetComboBox2.Text = ""
                 End If
@@ -52,6 +53,42 @@ Partial Class CustomerForm
             ' values.
             MessageBox.Show("" & ex.Message & "", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Points the names that CheckBoxChanged copies through at the tab that the box fills and the
+    ''' tab it copies from: the shipping tab from the customer's, the billing tab from the shipping
+    ''' tab. The country is copied first, by value, so that the state list holds its zones.
+    ''' </summary>
+    Private Sub PointCopyAt(ByVal box As CheckBox)
+        Dim customer() As Control = {txtFirstName, txtLastName, txtCompany, txtStreetAddress, txtAddressLine2, txtCity, txtPostcode, cbCountry, cbState, txtMI}
+        Dim shipping() As Control = {txtShippingFirstName, txtShippingLastName, txtShippingCompany, txtShippingStreetAddress, txtShippingAddressLine2,
+            txtShippingCity, txtShippingPostcode, cbShippingCountry, cbShippingState, txtShippingMI}
+        Dim billing() As Control = {txtBillingFirstName, txtBillingLastName, txtBillingCompany, txtBillingStreetAddress, txtBillingAddressLine2,
+            txtBillingCity, txtBillingPostcode, cbBillingCountry, cbBillingState, txtBillingMI}
+        Dim source() As Control = If(box Is chkInfoToShipping, customer, shipping)
+        Dim target() As Control = If(box Is chkInfoToShipping, shipping, billing)
+        OptionComboBox = If(box Is chkInfoToShipping, cbShippingOption, cbBillingOption)
+        SourceTextBox1 = source(0)
+        SourceTextBox2 = source(1)
+        SourceTextBox3 = source(2)
+        SourceTextBox4 = source(3)
+        SourceTextBox5 = source(4)
+        SourceTextBox6 = source(5)
+        SourceTextBox7 = source(6)
+        SourceComboBox1 = source(7)
+        SourceComboBox2 = source(8)
+        SourceComboBox3 = source(9)
+        TargetTextBox1 = target(0)
+        TargetTextBox2 = target(1)
+        TargetTextBox3 = target(2)
+        TargetTextBox4 = target(3)
+        TargetTextBox5 = target(4)
+        TargetTextBox6 = target(5)
+        TargetTextBox7 = target(6)
+        TargetComboBox1 = target(7)
+        TargetComboBox2 = target(8)
+        TargetComboBox3 = target(9)
     End Sub
 
     Private Delegate Sub ThreadCompleted()

@@ -4,8 +4,8 @@ Imports pespos.core.BusinessObjects
 
 Partial Public NotInheritable Class CustomerForm
 
-    ''' <summary>The countries (id as a String, name), copied into each country list.</summary>
-    Private _countries As New DataTable()
+    ''' <summary>The countries as list rows, copied into each country list.</summary>
+    Private _countries As DataTable = ListRows()
 
     ''' <summary>Reads the shop's countries, zones, customers and payment methods from its database.</summary>
     Private Sub CustomerForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
@@ -19,7 +19,9 @@ Partial Public NotInheritable Class CustomerForm
         Try
             Using db As New MySqlConnection(dbSettings.ConnectionString)
                 db.Open()
-                _countries = Query(db, "SELECT CAST(id AS CHAR) AS id, name FROM countries ORDER BY name")
+                For Each r As DataRow In Query(db, "SELECT id, name FROM countries ORDER BY name").Rows
+                    _countries.Rows.Add(r("id"), r("name"))
+                Next
                 For Each r As DataRow In Query(db, "SELECT id, country_id, name FROM zones ORDER BY name").Rows
                     Zones.Add(CInt(r("id")), New Zone With {.ZoneID = CInt(r("id")), .CountryID = CInt(r("country_id")), .Name = CStr(r("name"))})
                 Next
@@ -73,11 +75,21 @@ Partial Public NotInheritable Class CustomerForm
             .ZoneID = CStr(r("zone_id")), .CountryID = CStr(r("country_id"))}
     End Function
 
-    ''' <summary>The zones of a country ("" for every zone) as list rows: id as a String, name.</summary>
-    Private Function ZoneRows(ByVal countryID As String) As DataTable
+    ''' <summary>
+    ''' A list's rows: id (a String) and name, the blank entry ("", "") first, which a list shows
+    ''' when nothing is chosen.
+    ''' </summary>
+    Private Shared Function ListRows() As DataTable
         Dim rows As New DataTable()
         rows.Columns.Add("id")
         rows.Columns.Add("name")
+        rows.Rows.Add("", "")
+        Return rows
+    End Function
+
+    ''' <summary>The zones of a country ("" for every zone) as list rows.</summary>
+    Private Function ZoneRows(ByVal countryID As String) As DataTable
+        Dim rows As DataTable = ListRows()
         For Each z As Zone In Zones.Values
             If countryID = "" OrElse CStr(z.CountryID) = countryID Then
                 rows.Rows.Add(CStr(z.ZoneID), z.Name)
@@ -86,12 +98,11 @@ Partial Public NotInheritable Class CustomerForm
         Return rows
     End Function
 
-    ''' <summary>Shows rows of (id, name) in a list, by name, with nothing chosen.</summary>
+    ''' <summary>Shows list rows in a list, by name.</summary>
     Private Shared Sub Bind(ByVal list As ComboBox, ByVal rows As DataTable)
         list.DisplayMember = "name"
         list.ValueMember = "id"
         list.DataSource = rows
-        list.SelectedIndex = -1
     End Sub
 
     ''' <summary>

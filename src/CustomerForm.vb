@@ -301,8 +301,8 @@ Partial Public NotInheritable Class CustomerForm
     Private Sub InitializeComponent()
         Dim list As Func(Of ComboBox) = Function() New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList}
         Dim gender As Func(Of ComboBox) = Function()
-                                              Dim cb As New ComboBox()
-                                              cb.Items.AddRange(New Object() {"m", "f"})
+                                              Dim cb As ComboBox = list()
+                                              cb.Items.AddRange(New Object() {"", "m", "f"})
                                               Return cb
                                           End Function
 

@@ -85,7 +85,7 @@ Public Class CustomerFormTests
             form.txtBillingCompany.Text = "Bill Co"
             ClickRow(form, 1)
             Assert.Equal("Bob", form.txtFirstName.Text)
-            Assert.Equal({"", "", -1, -1}, {form.txtShippingFirstName.Text, form.txtBillingCompany.Text, form.cbShippingCountry.SelectedIndex, form.cbShippingState.SelectedIndex})
+            Assert.Equal({"", "", "", ""}, {form.txtShippingFirstName.Text, form.txtBillingCompany.Text, form.cbShippingCountry.SelectedValue, form.cbShippingState.SelectedValue})
 
             ClickRow(form, 0)
             Assert.Equal({"Typed", "France", "Alsace", "Bill Co", "Engines Ltd"},
@@ -125,6 +125,40 @@ Public Class CustomerFormTests
 
             form.cbShippingOption.SelectedIndex = 0
             Assert.Equal({"Ann", "Alsace", "France"}, {form.txtShippingFirstName.Text, form.cbShippingState.Text, form.cbShippingCountry.Text})
+        End Using
+    End Sub
+
+    ''' <summary>What a tab shows: names, company, street, line 2, city, postcode, country, state, gender.</summary>
+    Private Shared Function Shown(ParamArray fields() As Control) As String()
+        Return fields.Select(Function(c) c.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SameAsBoxesCopyOneTabIntoTheNextAndClearItWhenUnticked()
+        Using form = StartForm()
+            ClickRow(form, 0)
+            Dim shipping = Function() Shown(form.txtShippingFirstName, form.txtShippingLastName, form.txtShippingCompany, form.txtShippingStreetAddress,
+                form.txtShippingAddressLine2, form.txtShippingCity, form.txtShippingPostcode, form.cbShippingCountry, form.cbShippingState, form.txtShippingMI)
+            Dim billing = Function() Shown(form.txtBillingFirstName, form.txtBillingLastName, form.txtBillingCompany, form.txtBillingStreetAddress,
+                form.txtBillingAddressLine2, form.txtBillingCity, form.txtBillingPostcode, form.cbBillingCountry, form.cbBillingState, form.txtBillingMI)
+            Dim ada = {"Ada", "Lovelace", "Engines Ltd", "1 Main St", "Flat 2", "Berlin", "10115", "Germany", "Berlin", "f"}
+            Dim blank = Enumerable.Repeat("", 10).ToArray()
+
+            form.cbShippingOption.SelectedValue = "101"
+            form.chkInfoToShipping.Checked = True
+            Assert.Equal(ada, shipping())
+            Assert.Equal({"", "", "10"}, {form.cbShippingOption.Text, form.cbShippingOption.SelectedValue, form.cbShippingState.SelectedValue})
+
+            form.cbBillingState.SelectedValue = "20"
+            form.chkBillingSameAs.Checked = True
+            Assert.Equal(ada, billing())
+            Assert.Equal("10", form.cbBillingState.SelectedValue)
+
+            form.chkBillingSameAs.Checked = False
+            Assert.Equal(blank, billing())
+            form.chkInfoToShipping.Checked = False
+            Assert.Equal(blank, shipping())
+            Assert.Equal({"", "", ""}, {form.cbShippingCountry.SelectedValue, form.cbShippingState.SelectedValue, CStr(form.txtShippingMI.SelectedItem)})
         End Using
     End Sub
 
