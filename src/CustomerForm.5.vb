@@ -56,6 +56,7 @@ Partial Public NotInheritable Class CustomerForm
         Bind(cbState, ZoneRows(""))
         Bind(cbShippingState, ZoneRows(""))
         Bind(cbBillingState, ZoneRows(""))
+        cbPaymentMethod.DataSource = CopyPaymentMethods(PaymentMethods).Keys.ToList()
     End Sub
 
     Private Shared Function Query(ByVal db As MySqlConnection, ByVal sql As String) As DataTable

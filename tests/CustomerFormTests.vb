@@ -6,8 +6,8 @@ Imports pespos.core.BusinessObjects
 Public Class CustomerFormTests
 
     ''' <summary>Starts the window as the program does and lets it handle its events.</summary>
-    Private Shared Function StartForm() As ___codefort.CustomerForm
-        TestDatabase.Fill()
+    Private Shared Function StartForm(ParamArray paymentMethods() As String) As ___codefort.CustomerForm
+        TestDatabase.Fill(paymentMethods)
         Dim form As New ___codefort.CustomerForm()
         form.Show()
         Application.DoEvents()
@@ -160,6 +160,31 @@ Public Class CustomerFormTests
             Assert.Equal(blank, shipping())
             Assert.Equal({"", "", ""}, {form.cbShippingCountry.SelectedValue, form.cbShippingState.SelectedValue, CStr(form.txtShippingMI.SelectedItem)})
         End Using
+    End Sub
+
+    Private Shared Function Listed(ByVal list As ComboBox) As String()
+        Return list.Items.Cast(Of Object).Select(Function(i) list.GetItemText(i)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub PaymentMethodsAreListedByNameAfterABlankEntry()
+        Using form = StartForm()
+            Assert.Equal({"", "Cash", "Card"}, Listed(form.cbPaymentMethod))
+            form.cbPaymentMethod.SelectedIndex = 2
+            ClickRow(form, 0)
+            Assert.Equal("", form.cbPaymentMethod.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APaymentMethodNameTakenTwiceOrBlankShowsAMessageAndListsWhatCameBefore()
+        For Each clash In {(Names:={"Cash", "Card", "Cash", "Cheque"}, Listed:={"", "Cash", "Card"}), (Names:={"Cash", "", "Card"}, Listed:={"", "Cash"})}
+            Dim form As ___codefort.CustomerForm = Nothing
+            Assert.Equal(1, MessageBoxesShownBy(Sub() form = StartForm(clash.Names)))
+            Using form
+                Assert.Equal(clash.Listed, Listed(form.cbPaymentMethod))
+            End Using
+        Next
     End Sub
 
 End Class

@@ -3,7 +3,8 @@ Imports MySqlConnector
 ''' <summary>Fills the tests' database (pespos_test, made by setup.sh) and points the program at it.</summary>
 Public Module TestDatabase
 
-    Public Sub Fill()
+    ''' <summary>Fills the database; the payment methods are Cash and Card unless others are named.</summary>
+    Public Sub Fill(ParamArray paymentMethods() As String)
         AppSettings.Default("DbName") = "pespos_test"
         Using db As New MySqlConnection("Server=localhost;Database=pespos_test;User ID=pespos;Password=pespos")
             db.Open()
@@ -20,8 +21,9 @@ Public Module TestDatabase
             Insert(db, "address_book", 100, 1, "Ada", "Byron", "f", "Home Co", "5 Port Rd", "Unit 1", "Hamburg", "20095", 11, 1)
             Insert(db, "address_book", 101, 1, "Ann", "King", "f", "", "7 Quai Est", "", "Strasbourg", "67000", 20, 2)
             Insert(db, "address_book", 200, 2, "Bob", "Stone", "m", "", "3 Allee", "", "Mulhouse", "68100", 20, 2)
-            Insert(db, "payment_methods", 1, "Cash")
-            Insert(db, "payment_methods", 2, "Card")
+            For Each name In If(paymentMethods.Length > 0, paymentMethods, {"Cash", "Card"})
+                Insert(db, "payment_methods", DBNull.Value, name)
+            Next
         End Using
     End Sub
 
