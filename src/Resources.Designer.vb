@@ -10,7 +10,7 @@ Namespace My.Resources
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"), _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
-Friend Module Resources2
+Friend Module Resources
 
     Private resourceMan As Global.System.Resources.ResourceManager
 
@@ -23,7 +23,7 @@ Friend Module Resources2
     Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
         Get
             If Object.ReferenceEquals(resourceMan, Nothing) Then
-                resourceMan = New Global.System.Resources.ResourceManager("___codefort.Resources", GetType(Resources2).Assembly)
+                resourceMan = New Global.System.Resources.ResourceManager("___codefort.Resources", GetType(Resources).Assembly)
             End If
             Return resourceMan
         End Get
