@@ -16,8 +16,7 @@ Partial Public NotInheritable Class CustomerForm
                 Exit Sub
             End If
             If Not _currentCustomer Is Nothing Then
-                Dim previousCustomer As Customer = _currentCustomer
-                SaveCustomerAt(previousCustomer, _selectedIndex)
+                SaveCustomerAt(_currentCustomer, _selectedIndex)
             End If
 
             Dim ID As String = dgvCustomers.Item(StaticInitializerHolder.GetString("|JLKPRZMv{"), e.RowIndex).Value.ToString()
@@ -38,7 +37,7 @@ Partial Public NotInheritable Class CustomerForm
             DisplayCustomerLocation(CInt(C.CountryID), CInt(C.ZoneID), C.ShippingInfo, C.BillingInfo)
             txtFirstName.Text = C.FirstName
             txtLastName.Text = C.LastName
-            txtMI.Text = CStr(C.Gender)
+            txtMI.Text = C.Gender
             txtCompany.Text = C.Company
             txtStreetAddress.Text = C.StreetAddress
             txtAddressLine2.Text = C.Address2
@@ -117,15 +116,15 @@ Partial Public NotInheritable Class CustomerForm
                     If Not address Is Nothing Then
                         txtShippingFirstName.Text = address.FirstName
                         txtShippingLastName.Text = address.LastName
-                        txtShippingMI.Text = CStr(address.Gender)
+                        txtShippingMI.Text = address.Gender
                         txtShippingCompany.Text = address.Company
                         txtShippingStreetAddress.Text = address.StreetAddress
                         txtShippingAddressLine2.Text = address.Address2
                         txtShippingCity.Text = address.City
                         txtShippingPostCode.Text = address.PostCode
-                        cbShippingCountry.SelectedValue = CStr(address.CountryID)
+                        cbShippingCountry.SelectedValue = address.CountryID
                         ShippingCountryChanged(sender, New EventArgs())
-                        cbShippingState.SelectedValue = CStr(address.ZoneID)
+                        cbShippingState.SelectedValue = address.ZoneID
                     End If
                 End If
             End If

@@ -51,7 +51,7 @@ Partial Class CustomerForm
         Catch ex As Exception
             ' An exception stops the copy partway, so target fields already set keep their new
             ' values.
-            MessageBox.Show("" & ex.Message & "", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 

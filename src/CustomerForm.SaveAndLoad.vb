@@ -92,7 +92,6 @@ Partial Public Class CustomerForm
             cust.ShippingInfo = ship
             cust.BillingInfo = billing
             Customers(i) = cust
-            Exit Sub
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, My.Resources.o, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -133,13 +132,13 @@ Partial Public Class CustomerForm
                 If String.IsNullOrEmpty(ship.ZoneID) Then
                     cbShippingState.SelectedValue = ""
                 Else
-                    cbShippingState.SelectedValue = CStr(IIf(Not ship.ZoneID Is Nothing, ship.ZoneID.ToString, ""))
+                    cbShippingState.SelectedValue = ship.ZoneID
                 End If
 
                 If String.IsNullOrEmpty(ship.CountryID) Then
                     cbShippingCountry.SelectedValue = ""
                 Else
-                    cbShippingCountry.SelectedValue = CStr(IIf(Not ship.CountryID Is Nothing, ship.CountryID.ToString, ""))
+                    cbShippingCountry.SelectedValue = ship.CountryID
                 End If
             End If
 
@@ -164,11 +163,11 @@ Partial Public Class CustomerForm
                 If String.IsNullOrEmpty(billing.ZoneID) Then
                     cbBillingState.SelectedValue = ""
                 Else
-                    cbBillingState.SelectedValue = CStr(IIf(Not billing.ZoneID Is Nothing, billing.ZoneID.ToString, ""))
+                    cbBillingState.SelectedValue = billing.ZoneID
                 End If
 
                 If Not String.IsNullOrEmpty(billing.CountryID) Then
-                    cbBillingCountry.SelectedValue = CStr(IIf(Not billing.CountryID Is Nothing, billing.CountryID.ToString, ""))
+                    cbBillingCountry.SelectedValue = billing.CountryID
                 Else
                     cbBillingCountry.SelectedValue = ""
                 End If
